@@ -11,18 +11,18 @@ Public Class SettingsManager
     ''' leaves that value unread in existing files, where it stays at its default.
     ''' </summary>
     Public Class ProgramSettings
-        Public DownloadDirectory As String
+        Public DownloadDirectory As String = ""
         ''' <summary>
         ''' Enum values are stored by member name, so renaming a member makes older files fail to
         ''' load.
         ''' </summary>
         Public OriginalHandling As frmMain.OriginalHandling
-        Public HandlingDirectory As String
+        Public HandlingDirectory As String = ""
         Public AlwaysOnTop As Boolean
         Public ShowLogWindow As Boolean
         Public Location As Point
         Public PlaySounds As Boolean
-        Public MonitorDirectory As String
+        Public MonitorDirectory As String = ""
         Public EnableMonitorDirectory As Boolean
     End Class
 #End Region
@@ -40,7 +40,7 @@ Public Class SettingsManager
     End Sub
 
     ''' <summary>
-    ''' Defaults: strings Nothing, booleans False, Location at 0,0, OriginalHandling the enum's zero
+    ''' Defaults: strings empty, booleans False, Location at 0,0, OriginalHandling the enum's zero
     ''' value.
     ''' </summary>
     Public Sub New()

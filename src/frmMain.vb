@@ -505,6 +505,10 @@ DONE:
         If port = 0 Then
             Return ""
         End If
+        If addr.Contains(":") Then
+            port = CInt(addr.Substring(addr.IndexOf(":"c) + 1))
+            addr = addr.Remove(addr.IndexOf(":"c))
+        End If
 
         Dim tc As New TcpClient(addr, port)
         Dim cmd1 As Byte() = System.Text.Encoding.ASCII.GetBytes(String.Format("HEAD {0} HTTP/1.1{1}", path, vbCrLf))

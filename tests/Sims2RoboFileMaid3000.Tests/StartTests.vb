@@ -1,0 +1,17 @@
+Public Class StartTests
+    <Fact>
+    Public Sub FirstStartLogsTheSettingsAndWritesTheSettingsFile()
+        File.Delete(frmMain.SettingsFile)
+
+        Using main As New frmMain
+            Dim log As frmLog = GetType(frmMain).GetField("LogWindow", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(main)
+            Dim lines As String() = log.ParentNodeCollection.Cast(Of TreeNode).Select(Function(tn) tn.Text).ToArray
+
+            Assert.Contains("Downloads Directory: " & Path.Combine(My.Computer.FileSystem.SpecialDirectories.MyDocuments, "EA Games\The Sims 2\Downloads"), lines)
+            Assert.Contains("Originals will be left in its current location", lines)
+            Assert.Contains("Monitor Directory: Disabled", lines)
+            Assert.True(File.Exists(frmMain.SettingsFile))
+            log.Dispose()
+        End Using
+    End Sub
+End Class
