@@ -787,7 +787,7 @@ DONE:
                     np = IO.Path.Combine(System.IO.Path.GetTempPath, System.IO.Path.GetFileName(p))
             End Select
 
-            System.IO.File.Copy(p, np)
+            System.IO.File.Copy(p, np, True)
 
             Select Case Settings.OriginalHandling
                 Case OriginalHandling.PermanantlyDelete, OriginalHandling.Move

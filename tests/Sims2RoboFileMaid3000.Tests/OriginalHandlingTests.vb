@@ -56,7 +56,7 @@ Public Class OriginalHandlingTests
             Next
         Finally
             Environment.SetEnvironmentVariable("XDG_DATA_HOME", Nothing)
-            Directory.Delete(trash, True)
+            If Directory.Exists(trash) Then Directory.Delete(trash, True)
         End Try
     End Sub
 End Class

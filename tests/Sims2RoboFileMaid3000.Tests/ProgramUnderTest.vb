@@ -17,9 +17,10 @@ Public Class ProgramUnderTest
 
     Private ReadOnly answers As New Queue(Of Func(Of Action))
     ''' <summary>
-    ''' The titles of modal windows that opened with no answer waiting; each was cancelled.
+    ''' What went wrong in answering: an answer that failed, a modal window that nobody answered.
     ''' </summary>
-    Private ReadOnly unexpected As New List(Of String)
+    Private ReadOnly failures As New List(Of String)
+    Private lastAnswer As Date = Now
     Private WithEvents answerTimer As New Timer With {.Interval = 50}
 
     Public Sub New(Optional ByVal configure As Action(Of SettingsManager) = Nothing)
@@ -115,11 +116,11 @@ Public Class ProgramUnderTest
     End Sub
 
     ''' <summary>
-    ''' Answers the next modal window of type T that the program opens, after those already
-    ''' waiting to be answered.
+    ''' Answers the next modal window of type T (and of that title, where one is given) that the
+    ''' program opens, after those already waiting to be answered.
     ''' </summary>
-    Public Sub Answer(Of T As Form)(ByVal act As Action(Of T))
-        Enqueue(Function(f) TypeOf f Is T, Sub(f) act(f))
+    Public Sub Answer(Of T As Form)(ByVal act As Action(Of T), Optional ByVal title As String = Nothing)
+        Enqueue(Function(f) TypeOf f Is T AndAlso (title Is Nothing OrElse f.Text = title), Sub(f) act(f))
     End Sub
 
     ''' <summary>
@@ -136,6 +137,7 @@ Public Class ProgramUnderTest
     End Sub
 
     Private Sub Enqueue(ByVal isIt As Func(Of Form, Boolean), ByVal act As Action(Of Form))
+        lastAnswer = Now
         answers.Enqueue(Function()
                             Dim f As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso isIt(x))
                             If f Is Nothing Then Return Nothing
@@ -144,20 +146,26 @@ Public Class ProgramUnderTest
     End Sub
 
     Private Sub answerTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles answerTimer.Tick
-        If answers.Count > 0 Then
-            Dim act As Action = answers.Peek()()
+        Dim act As Action = If(answers.Count > 0, answers.Peek()(), Nothing)
+        If act IsNot Nothing Then
+            answers.Dequeue()
+            lastAnswer = Now
             ' Posted, not run here: a window the answer opens runs its own loop, and Mono does
             ' not tick a timer again while its tick is running.
-            If act IsNot Nothing Then
-                answers.Dequeue()
-                Main.BeginInvoke(act)
-            End If
-            Return
+            Main.BeginInvoke(Sub()
+                                 Try
+                                     act()
+                                 Catch ex As Exception
+                                     failures.Add(ex.Message)
+                                 End Try
+                             End Sub)
+        ElseIf answers.Count = 0 Or Now > lastAnswer.AddSeconds(10) Then
+            ' A window that no answer is waiting for would hold the test forever.
+            For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList
+                failures.Add("Unanswered window: " & f.Text)
+                f.DialogResult = DialogResult.Cancel
+            Next
         End If
-        For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList
-            unexpected.Add(f.Text)
-            f.DialogResult = DialogResult.Cancel
-        Next
     End Sub
 
     ''' <summary>
@@ -187,8 +195,8 @@ Public Class ProgramUnderTest
     End Function
 
     ''' <summary>
-    ''' Fails the test where a window the test meant to answer never opened, or one it did not
-    ''' expect did.
+    ''' Fails the test where a window the test meant to answer never opened, or answering went
+    ''' wrong.
     ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         answerTimer.Dispose()
@@ -196,6 +204,6 @@ Public Class ProgramUnderTest
         Main.Dispose()
         Directory.Delete(Root, True)
         Assert.True(answers.Count = 0, answers.Count & " windows to answer never opened.")
-        Assert.True(unexpected.Count = 0, "Unexpected windows: " & String.Join(", ", unexpected))
+        Assert.Empty(failures)
     End Sub
 End Class
