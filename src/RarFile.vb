@@ -49,8 +49,9 @@ Public Class RarFile
         Do
             arc = RarArchive.Open(path, New ReaderOptions With {.Password = password})
             Try
-                If arc.Entries.Count >= 0 Then Exit Do
-            Catch ex As Security.Cryptography.CryptographicException
+                arc.Entries.ToList()
+                Exit Do
+            Catch ex As SharpCompress.Common.CryptographicException
                 arc.Dispose()
                 If Not AskPassword(msg) Then Throw
                 msg = "The password was wrong."

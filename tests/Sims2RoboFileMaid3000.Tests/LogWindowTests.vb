@@ -16,6 +16,7 @@ Public Class LogWindowTests
     Public Sub ADamagedArchiveOrEntryIsMarked()
         Using p As New ProgramUnderTest
             Dim notZip As String = p.MakeFile("NotAZip.zip")
+            Dim notRar As String = p.MakeFile("NotARar.rar")
             ' The entry's deflated data, after the local header and its name, is overwritten with
             ' bytes that no inflater takes.
             Dim damaged As String = p.MakeZip("Damaged.zip", p.MakeFile("Lamp.package"))
@@ -25,11 +26,13 @@ Public Class LogWindowTests
             Next
             File.WriteAllBytes(damaged, bytes)
 
-            p.Run(Sub() p.Drop(notZip, damaged))
+            p.Run(Sub() p.Drop(notZip, notRar, damaged))
 
             Dim top As TreeNodeCollection = p.LogWindow.ParentNodeCollection
-            Dim warning As TreeNode = top.Cast(Of TreeNode).Single(Function(tn) tn.Text = "Error Opening File ""NotAZip.zip"", may not be a valid archive.")
-            Assert.Equal(frmLog.ItemIcon.Warning, CType(warning.ImageIndex, frmLog.ItemIcon))
+            For Each name In {"NotAZip.zip", "NotARar.rar"}
+                Dim warning As TreeNode = top.Cast(Of TreeNode).Single(Function(tn) tn.Text = "Error Opening File """ & name & """, may not be a valid archive.")
+                Assert.Equal(frmLog.ItemIcon.Warning, CType(warning.ImageIndex, frmLog.ItemIcon))
+            Next
             Dim failed As TreeNode = top.Cast(Of TreeNode).Single(Function(tn) tn.Text = "Processing File ""Damaged.zip""...").Nodes(0)
             Assert.Equal("Failed to Extract File ""Lamp.package""", failed.Text)
             Assert.Equal(frmLog.ItemIcon.ErrorIcon, CType(failed.ImageIndex, frmLog.ItemIcon))
