@@ -45,18 +45,15 @@ Public Class RarFile
     ''' </summary>
     Public Sub New(ByVal path As String)
         Me.path = path
-        Dim msg As String = Nothing
-        Do
+        arc = RarArchive.Open(path)
+        Try
+            arc.Entries.ToList()
+        Catch ex As SharpCompress.Common.CryptographicException
+            arc.Dispose()
+            If Not AskPassword(Nothing) Then Throw
             arc = RarArchive.Open(path, New ReaderOptions With {.Password = password})
-            Try
-                arc.Entries.ToList()
-                Exit Do
-            Catch ex As SharpCompress.Common.CryptographicException
-                arc.Dispose()
-                If Not AskPassword(msg) Then Throw
-                msg = "The password was wrong."
-            End Try
-        Loop
+            arc.Entries.ToList()
+        End Try
     End Sub
 
     Private Function AskPassword(ByVal msg As String) As Boolean
