@@ -1,14 +1,9 @@
+''' <summary>
+''' The overwrite prompt's layout, asking instead whether to move a file that no program opens.
+''' Yes gives OK and No gives Cancel, as there.
+''' </summary>
 Public Class frmNoFileAssoc
-    Public Property Remember As Boolean
-        Get
-            Return CheckBox1.Checked
-        End Get
-        Set(value As Boolean)
-            CheckBox1.Checked = value
-        End Set
-    End Property
-
-    Public Property FileName As String
+    Public Shadows Property FileName As String
         Get
             Return f
         End Get
