@@ -1,37 +1,17 @@
 Public Class DownloadTests
     ''' <summary>
-    ''' Serves the test's folder on a free port of this machine with the stand-in content site.
+    ''' Runs the test on the program with the stand-in content site serving the test's folder on a
+    ''' free port of this machine, at the URL handed to the test.
     ''' </summary>
-    Private Shared Function StartSite(ByVal p As ProgramUnderTest, ByRef site As Net.HttpListener) As String
-        Dim free As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        free.Start()
-        Dim port As Integer = CType(free.LocalEndpoint, Net.IPEndPoint).Port
-        free.Stop()
-        site = ContentSite.Serve(p.Root, port)
-        Return "http://127.0.0.1:" & port & "/"
-    End Function
-
-    <Fact>
-    Public Sub DownloadsFromTheMenuAndFromADroppedLinkAreProcessed()
+    Private Shared Sub WithSite(ByVal test As Action(Of ProgramUnderTest, String))
         Using p As New ProgramUnderTest
-            Dim site As Net.HttpListener = Nothing
-            Dim url As String = StartSite(p, site)
+            Dim free As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+            free.Start()
+            Dim port As Integer = CType(free.LocalEndpoint, Net.IPEndPoint).Port
+            free.Stop()
+            Dim site As Net.HttpListener = ContentSite.Serve(p.Root, port)
             Try
-                Dim id As String = Guid.NewGuid.ToString("N")
-                p.MakeZip("7-Hair" & id & ".zip", p.MakeFile("Hair" & id & ".package"))
-                p.MakeFile("8-Sofa" & id & ".package")
-
-                ' getfile.php names the file by a redirect, attachment.php by Content-disposition.
-                p.Run(Sub() p.DropUrl(url & "getfile.php?file=7"))
-                p.Answer(Of frmPrompt)(Sub(f)
-                                           f.InputText = url & "attachment.php?attachmentid=8"
-                                           f.OK_Button.PerformClick()
-                                       End Sub)
-                p.Run(Sub() p.Main.DownloadFileToolStripMenuItem.PerformClick())
-
-                Assert.True(File.Exists(Path.Combine(p.Downloads, "Hair" & id & ".package")))
-                Assert.Equal("DBPF 8-Sofa" & id & ".package", File.ReadAllText(Path.Combine(p.Downloads, "8-Sofa" & id & ".package")))
-                Assert.Contains("Download Complete (7-Hair" & id & ".zip)", p.Log)
+                test(p, "http://127.0.0.1:" & port & "/")
             Finally
                 site.Stop()
             End Try
@@ -39,25 +19,40 @@ Public Class DownloadTests
     End Sub
 
     <Fact>
-    Public Sub ALinkToNoContentOrNotOverHttpIsRefused()
-        Using p As New ProgramUnderTest
-            Dim site As Net.HttpListener = Nothing
-            Dim url As String = StartSite(p, site)
-            Try
-                p.MakeFile("9-readme.txt")
-                For Each link In {url & "attachment.php?attachmentid=9", "ftp://127.0.0.1/files/readme"}
-                    p.Answer(Of frmPrompt)(Sub(f)
-                                               f.InputText = link
-                                               f.OK_Button.PerformClick()
-                                           End Sub)
-                    p.Main.DownloadFileToolStripMenuItem.PerformClick()
-                Next
-                p.Pump(100)
+    Public Sub DownloadsFromTheMenuAndFromADroppedLinkAreProcessed()
+        WithSite(Sub(p, url)
+                     Dim id As String = Guid.NewGuid.ToString("N")
+                     p.MakeZip("7-Hair" & id & ".zip", p.MakeFile("Hair" & id & ".package"))
+                     p.MakeFile("8-Sofa" & id & ".package")
 
-                Assert.EndsWith("Invalid File: " & url & "attachment.php?attachmentid=9" & vbLf & "An Error Occurred Downloading ftp://127.0.0.1/files/readme" & vbLf, p.Log)
-            Finally
-                site.Stop()
-            End Try
-        End Using
+                     ' getfile.php names the file by a redirect, attachment.php by Content-disposition.
+                     p.Run(Sub() p.DropUrl(url & "getfile.php?file=7"))
+                     p.Answer(Of frmPrompt)(Sub(f)
+                                                f.InputText = url & "attachment.php?attachmentid=8"
+                                                f.OK_Button.PerformClick()
+                                            End Sub)
+                     p.Run(Sub() p.Main.DownloadFileToolStripMenuItem.PerformClick())
+
+                     Assert.True(File.Exists(Path.Combine(p.Downloads, "Hair" & id & ".package")))
+                     Assert.Equal("DBPF 8-Sofa" & id & ".package", File.ReadAllText(Path.Combine(p.Downloads, "8-Sofa" & id & ".package")))
+                     Assert.Contains("Download Complete (7-Hair" & id & ".zip)", p.Log)
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ALinkToNoContentOrNotOverHttpIsRefused()
+        WithSite(Sub(p, url)
+                     p.MakeFile("9-readme.txt")
+                     For Each link In {url & "attachment.php?attachmentid=9", "ftp://127.0.0.1/files/readme"}
+                         p.Answer(Of frmPrompt)(Sub(f)
+                                                    f.InputText = link
+                                                    f.OK_Button.PerformClick()
+                                                End Sub)
+                         p.Main.DownloadFileToolStripMenuItem.PerformClick()
+                     Next
+                     p.Pump(100)
+
+                     Assert.EndsWith("Invalid File: " & url & "attachment.php?attachmentid=9" & vbLf & "An Error Occurred Downloading ftp://127.0.0.1/files/readme" & vbLf, p.Log)
+                 End Sub)
     End Sub
 End Class
