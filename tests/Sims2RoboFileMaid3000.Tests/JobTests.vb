@@ -103,7 +103,7 @@ Public Class JobTests
             Assert.True(p.Main.IsDisposed)
 
             Using again As New frmMain
-                Dim log As frmLog = GetType(frmMain).GetField("LogWindow", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(again)
+                Dim log As frmLog = ProgramUnderTest.LogWindowOf(again)
                 Assert.True(again.TopMost And again.mnuAlwaysOnTop.Checked)
                 Assert.True(log.Visible)
                 Assert.Equal(New Point(70, 80), again.Location)

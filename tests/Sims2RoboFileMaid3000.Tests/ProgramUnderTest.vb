@@ -41,9 +41,16 @@ Public Class ProgramUnderTest
 
     Public ReadOnly Property LogWindow As frmLog
         Get
-            Return Field("LogWindow")
+            Return LogWindowOf(Main)
         End Get
     End Property
+
+    ''' <summary>
+    ''' The log window of a frmMain, also of one a test started itself.
+    ''' </summary>
+    Public Shared Function LogWindowOf(ByVal main As frmMain) As frmLog
+        Return GetType(frmMain).GetField("LogWindow", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(main)
+    End Function
 
     Public Function Field(ByVal name As String) As Object
         Return GetType(frmMain).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Main)

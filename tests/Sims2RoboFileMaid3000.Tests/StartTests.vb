@@ -4,7 +4,7 @@ Public Class StartTests
         File.Delete(frmMain.SettingsFile)
 
         Using main As New frmMain
-            Dim log As frmLog = GetType(frmMain).GetField("LogWindow", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(main)
+            Dim log As frmLog = ProgramUnderTest.LogWindowOf(main)
             Dim lines As String() = log.ParentNodeCollection.Cast(Of TreeNode).Select(Function(tn) tn.Text).ToArray
 
             Assert.Contains("Downloads Directory: " & Path.Combine(My.Computer.FileSystem.SpecialDirectories.MyDocuments, "EA Games\The Sims 2\Downloads"), lines)
