@@ -44,10 +44,12 @@ Public Class frmLog
     End Function
 
     Public Function AddItem(ByVal nodes As TreeNodeCollection, ByVal text As String, ByVal icon As ItemIcon) As TreeNode
-        Dim tn As TreeNode = nodes.Add(text)
+        Dim tn As TreeNode = nodes.Add(Now.ToString("HH:mm:ss") & " " & text)
         tn.ImageIndex = icon
         tn.SelectedImageIndex = icon
         tn.EnsureVisible()
+        ' A run goes on between lines: the window handles its clicks and drops meanwhile.
+        Application.DoEvents()
         Return tn
     End Function
 

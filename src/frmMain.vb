@@ -187,6 +187,7 @@ DONE:
 
                 If res Then
                     If IO.File.Exists(tf) Then
+                        If tf.Replace("/"c, "\"c) <> p Then IO.File.Delete(p)
                         IO.File.Move(tf, p)
                         Return True
                     Else
@@ -498,13 +499,14 @@ DONE:
             Return p.Substring(p.LastIndexOf("/"c) + 1)
         End If
 
-        Dim addr As String = p.Substring(p.IndexOf("://") + 3, p.IndexOf("/", p.IndexOf("://") + 3) - (p.IndexOf("://") + 3)).Trim
-        Dim path As String = p.Substring(p.IndexOf("/", p.IndexOf("://") + 3)).Trim
         Dim port As Integer = IIf(p.StartsWith("http://"), 80, IIf(p.StartsWith("https://"), 443, 0))
 
         If port = 0 Then
             Return ""
         End If
+
+        Dim addr As String = p.Substring(p.IndexOf("://") + 3, p.IndexOf("/", p.IndexOf("://") + 3) - (p.IndexOf("://") + 3)).Trim
+        Dim path As String = p.Substring(p.IndexOf("/", p.IndexOf("://") + 3)).Trim
         If addr.Contains(":") Then
             port = CInt(addr.Substring(addr.IndexOf(":"c) + 1))
             addr = addr.Remove(addr.IndexOf(":"c))
@@ -635,6 +637,7 @@ DONE:
 
         ProcessingFiles = False
         frmOverwrite.Remember = False
+        If cancel Then fQueue.Clear()
         cancel = False
         lnkCancel.Visible = False
         pb.Value = 0

@@ -35,7 +35,8 @@ Public Class DownloadTests
 
                      Assert.True(File.Exists(Path.Combine(p.Downloads, "Hair" & id & ".package")))
                      Assert.Equal("DBPF 8-Sofa" & id & ".package", File.ReadAllText(Path.Combine(p.Downloads, "8-Sofa" & id & ".package")))
-                     Assert.Contains("Download Complete (7-Hair" & id & ".zip)", p.Log)
+                     Dim hair As TreeNode = p.LogWindow.ParentNodeCollection.Cast(Of TreeNode).Single(Function(tn) ("7-Hair" & id & ".zip").Equals(tn.Tag))
+                     Assert.Matches("^\d\d:\d\d:\d\d Download Complete \(7-Hair" & id & "\.zip\)$", hair.Text)
                  End Sub)
     End Sub
 
@@ -43,7 +44,7 @@ Public Class DownloadTests
     Public Sub ALinkToNoContentOrNotOverHttpIsRefused()
         WithSite(Sub(p, url)
                      p.MakeFile("9-readme.txt")
-                     For Each link In {url & "attachment.php?attachmentid=9", "ftp://127.0.0.1/files/readme"}
+                     For Each link In {url & "attachment.php?attachmentid=9", "ftp://127.0.0.1/files/readme", ""}
                          p.Answer(Of frmPrompt)(Sub(f)
                                                     f.InputText = link
                                                     f.OK_Button.PerformClick()
@@ -52,7 +53,7 @@ Public Class DownloadTests
                      Next
                      p.Pump(100)
 
-                     Assert.EndsWith("Invalid File: " & url & "attachment.php?attachmentid=9" & vbLf & "An Error Occurred Downloading ftp://127.0.0.1/files/readme" & vbLf, p.Log)
+                     Assert.EndsWith("Invalid File: " & url & "attachment.php?attachmentid=9" & vbLf & "An Error Occurred Downloading ftp://127.0.0.1/files/readme" & vbLf & "An Error Occurred Downloading " & vbLf, p.Log)
                  End Sub)
     End Sub
 End Class

@@ -48,10 +48,10 @@ Public Class JobTests
             p.MakeFile("Folder\Sub\notes.txt")
             p.Answer(Of frmNoFileAssoc)(Sub(f) f.Cancel_Button.PerformClick())
 
-            Dim done As TreeNode = p.Run(Sub() p.Drop(folder))
+            Dim done As String = p.Run(Sub() p.Drop(folder))
 
-            Assert.StartsWith("Operation Complete in ", done.Text)
-            Assert.EndsWith(", Extracted 3 items.", done.Text)
+            Assert.StartsWith("Operation Complete in ", done)
+            Assert.EndsWith(", Extracted 3 items.", done)
             Assert.Equal({"Floor.package", "Wall.package"}, Directory.GetFiles(p.Downloads).Select(AddressOf Path.GetFileName).OrderBy(Function(n) n))
         End Using
     End Sub
@@ -148,24 +148,25 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub CancelEndsTheRunAtTheOpenPrompt()
-        Using p As New ProgramUnderTest
-            Dim chair As String = p.MakeFile("Chair.package")
-            Dim table As String = p.MakeFile("Table.package")
-            File.Copy(chair, Path.Combine(p.Downloads, "Chair.package"))
-            File.Copy(table, Path.Combine(p.Downloads, "Table.package"))
-            p.Answer(Of frmOverwritePrompt)(Sub(f)
-                                                Assert.True(p.Main.lnkCancel.Visible)
-                                                Dim click As Reflection.MethodInfo = GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                                                click.Invoke(p.Main.lnkCancel, {New LinkLabelLinkClickedEventArgs(p.Main.lnkCancel.Links(0))})
-                                                f.Cancel_Button.PerformClick()
-                                            End Sub)
+    Public Sub CancelEndsTheRunAndTheNextDropRunsAlone()
+        Using p As New ProgramUnderTest, click As New Timer With {.Interval = 1}
+            Dim files As String() = Enumerable.Range(1, 200).Select(Function(i) p.MakeFile("Many\" & i & ".package")).ToArray
+            ' The user's click waits in the window's queue until the run has copied a file.
+            AddHandler click.Tick, Sub()
+                                       If Not p.Main.lnkCancel.Visible OrElse Directory.GetFiles(p.Downloads).Length = 0 Then Exit Sub
+                                       click.Stop()
+                                       GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(p.Main.lnkCancel, {New LinkLabelLinkClickedEventArgs(p.Main.lnkCancel.Links(0))})
+                                   End Sub
+            click.Start()
 
-            Dim done As TreeNode = p.Run(Sub() p.Drop(chair, table))
-
-            Assert.StartsWith("Operation Cancelled in ", done.Text)
-            Assert.False(File.Exists(Path.Combine(p.Downloads, "Table[1].package")))
+            Assert.StartsWith("Operation Cancelled in ", p.Run(Sub() p.Drop(files)))
+            Dim copied As Integer = Directory.GetFiles(p.Downloads).Length
+            Assert.InRange(copied, 1, files.Length - 2)
             Assert.False(p.Main.lnkCancel.Visible)
+
+            Assert.StartsWith("Operation Complete in ", p.Run(Sub() p.Drop(p.MakeFile("Rug.package"))))
+            Assert.Contains("Processing 1 items...", p.Log)
+            Assert.Equal(copied + 1, Directory.GetFiles(p.Downloads).Length)
         End Using
     End Sub
 End Class

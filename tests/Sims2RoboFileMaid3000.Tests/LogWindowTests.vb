@@ -6,7 +6,7 @@ Public Class LogWindowTests
 
             p.Run(Sub() p.Drop(zip))
 
-            Assert.Matches("(?m)^Processing File ""Hair.zip""...\n  \d\d:\d\d:\d\d Extracted File ""Hair.package"", File Size: 0.0 KB, CRC: 0x[0-9A-F]+\n", p.Log)
+            Assert.Matches("(?m)^Processing File ""Hair.zip""...\n  Extracted File ""Hair.package"", File Size: 0.0 KB, CRC: 0x[0-9A-F]+\n", p.Log)
             Assert.Matches("(?m)^Operation Complete in [\d:.]+, Extracted 1 items.\n  1 Package Files\n  0 Sims2Pack Files\n", p.Log)
             Assert.Equal("DBPF Hair.package", File.ReadAllText(Path.Combine(p.Downloads, "Hair.package")))
         End Using
@@ -30,10 +30,10 @@ Public Class LogWindowTests
 
             Dim top As TreeNodeCollection = p.LogWindow.ParentNodeCollection
             For Each name In {"NotAZip.zip", "NotARar.rar"}
-                Dim warning As TreeNode = top.Cast(Of TreeNode).Single(Function(tn) tn.Text = "Error Opening File """ & name & """, may not be a valid archive.")
+                Dim warning As TreeNode = top.Cast(Of TreeNode).Single(Function(tn) ProgramUnderTest.Untimed(tn) = "Error Opening File """ & name & """, may not be a valid archive.")
                 Assert.Equal(frmLog.ItemIcon.Warning, CType(warning.ImageIndex, frmLog.ItemIcon))
             Next
-            Dim failed As TreeNode = top.Cast(Of TreeNode).Single(Function(tn) tn.Text = "Processing File ""Damaged.zip""...").Nodes(0)
+            Dim failed As TreeNode = top.Cast(Of TreeNode).Single(Function(tn) ProgramUnderTest.Untimed(tn) = "Processing File ""Damaged.zip""...").Nodes(0)
             Assert.Equal("Failed to Extract File ""Lamp.package""", failed.Text)
             Assert.Equal(frmLog.ItemIcon.ErrorIcon, CType(failed.ImageIndex, frmLog.ItemIcon))
         End Using

@@ -65,14 +65,21 @@ Public Class ProgramUnderTest
     End Function
 
     ''' <summary>
-    ''' The log tree as text, a line a node, two spaces of indent a level.
+    ''' A log line's text without the time that begins it.
+    ''' </summary>
+    Public Shared Function Untimed(ByVal tn As TreeNode) As String
+        Return Regex.Replace(tn.Text, "^\d\d:\d\d:\d\d ", "")
+    End Function
+
+    ''' <summary>
+    ''' The log tree as text, a line a node without its time, two spaces of indent a level.
     ''' </summary>
     Public Function Log() As String
         Dim sb As New Text.StringBuilder
         Dim add As Action(Of TreeNodeCollection, String) =
             Sub(nodes, indent)
                 For Each tn As TreeNode In nodes
-                    sb.Append(indent).Append(tn.Text).Append(vbLf)
+                    sb.Append(indent).Append(Untimed(tn)).Append(vbLf)
                     add(tn.Nodes, indent & "  ")
                 Next
             End Sub
@@ -100,10 +107,10 @@ Public Class ProgramUnderTest
 
     ''' <summary>
     ''' Does the action, then pumps messages until the log gains a top-level "Operation ..." line,
-    ''' and returns that line: the end of the run the action started.
+    ''' and returns that line without its time: the end of the run the action started.
     ''' </summary>
-    Public Function Run(ByVal action As Action) As TreeNode
-        Dim done As Func(Of List(Of TreeNode)) = Function() LogWindow.ParentNodeCollection.Cast(Of TreeNode).Where(Function(tn) tn.Text.StartsWith("Operation ")).ToList
+    Public Function Run(ByVal action As Action) As String
+        Dim done As Func(Of List(Of String)) = Function() LogWindow.ParentNodeCollection.Cast(Of TreeNode).Select(AddressOf Untimed).Where(Function(t) t.StartsWith("Operation ")).ToList
         Dim before As Integer = done().Count
         action()
         Dim deadline As Date = Now.AddSeconds(30)

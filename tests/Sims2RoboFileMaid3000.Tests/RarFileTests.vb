@@ -4,6 +4,9 @@ Public Class RarFileTests
     <Fact>
     Public Sub ADroppedRarIsUnpackedNestedArchivesToo()
         Using p As New ProgramUnderTest
+            ' Yes on the prompt replaces the Sofa.package already there.
+            File.WriteAllText(Path.Combine(p.Downloads, "Sofa.package"), "DBPF older")
+            p.Answer(Of frmOverwritePrompt)(Sub(f) f.OK_Button.PerformClick())
             p.Answer(Of frmNoFileAssoc)(Sub(f)
                                             Assert.Equal("Skin.sims2pack", Path.GetFileName(f.FileName))
                                             f.Cancel_Button.PerformClick()
@@ -13,7 +16,8 @@ Public Class RarFileTests
 
             Assert.Equal({"Hair.package", "Inner.package", "Sofa.package"}, Directory.GetFiles(p.Downloads).Select(AddressOf Path.GetFileName).OrderBy(Function(n) n))
             Assert.Equal(309, New FileInfo(Path.Combine(p.Downloads, "Hair.package")).Length)
-            Assert.Matches("(?m)^  .* Extracted File ""inner.zip"".*\n    Processing File ""inner.zip""...\n      .* Extracted File ""Inner.package""", p.Log)
+            Assert.Equal(259, New FileInfo(Path.Combine(p.Downloads, "Sofa.package")).Length)
+            Assert.Matches("(?m)^  Extracted File ""inner.zip"".*\n    Processing File ""inner.zip""...\n      Extracted File ""Inner.package""", p.Log)
             Assert.Contains("Extracted 4 items." & vbLf & "  3 Package Files" & vbLf & "  1 Sims2Pack Files", p.Log)
         End Using
     End Sub

@@ -5,7 +5,7 @@ Public Class StartTests
 
         Using main As New frmMain
             Dim log As frmLog = ProgramUnderTest.LogWindowOf(main)
-            Dim lines As String() = log.ParentNodeCollection.Cast(Of TreeNode).Select(Function(tn) tn.Text).ToArray
+            Dim lines As String() = log.ParentNodeCollection.Cast(Of TreeNode).Select(AddressOf ProgramUnderTest.Untimed).ToArray
 
             Assert.Contains("Downloads Directory: " & Path.Combine(My.Computer.FileSystem.SpecialDirectories.MyDocuments, "EA Games\The Sims 2\Downloads"), lines)
             Assert.Contains("Originals will be left in its current location", lines)
