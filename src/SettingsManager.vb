@@ -33,10 +33,10 @@ Public Class SettingsManager
     ''' from the file keep their default values.
     ''' </summary>
     Public Sub New(ByVal filename As String)
-        Dim fs As New FileStream(filename, FileMode.Open)
-        Dim x As New XmlSerializer(GetType(ProgramSettings))
-        Settings = DirectCast(x.Deserialize(fs), ProgramSettings)
-        fs.Close()
+        Using fs As New FileStream(filename, FileMode.Open)
+            Dim x As New XmlSerializer(GetType(ProgramSettings))
+            Settings = DirectCast(x.Deserialize(fs), ProgramSettings)
+        End Using
     End Sub
 
     ''' <summary>

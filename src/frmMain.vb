@@ -57,7 +57,7 @@ Partial Public Class frmMain
         If My.Application.CommandLineArgs.Count > 0 Then
             Dim fn As String = My.Application.CommandLineArgs(0)
             If fn.StartsWith("mts2://") Then
-                Dim fid As String = fn.Substring(7, fn.IndexOf("/"c, 7) - 7)
+                Dim fid As String = fn.Substring(7).Split("/"c)(0)
                 Dim url As String = Url1 + fid.ToString
 
                 If GetRemoteFilename(url) = "" Then
@@ -163,11 +163,12 @@ DONE:
 
         If arc.GetType.Equals(GetType(ZipFile)) Then
             Try
-                Dim zs As System.IO.Stream = CType(arc, ZipFile).GetInputStream(CType(entry, ZipEntry))
-                Dim zr As New System.IO.BinaryReader(zs)
-                Dim zfs As New System.IO.FileStream(p, IO.FileMode.Create)
-                zfs.Write(zr.ReadBytes(CInt(CType(entry, ZipEntry).Size)), 0, CInt(CType(entry, ZipEntry).Size))
-                zfs.Close()
+                Using zs As System.IO.Stream = CType(arc, ZipFile).GetInputStream(CType(entry, ZipEntry))
+                    Dim zr As New System.IO.BinaryReader(zs)
+                    Using zfs As New System.IO.FileStream(p, IO.FileMode.Create)
+                        zfs.Write(zr.ReadBytes(CInt(CType(entry, ZipEntry).Size)), 0, CInt(CType(entry, ZipEntry).Size))
+                    End Using
+                End Using
 
                 Dim fi As New System.IO.FileInfo(p)
                 Return (fi.Length = entry.Size)
@@ -227,7 +228,7 @@ DONE:
         Dim p As String
         For Each entry In arc
             If cancel Then
-                Exit Sub
+                Exit For
             End If
 
             Dim ntn As TreeNode = ValidateFile(entry.Name, tn)
@@ -485,7 +486,7 @@ DONE:
                 Try
                     wcOb.DownloadDataAsync(New Uri(p), tn)
                 Catch ex As Exception
-                    tn.Text = tn.Text.Substring(0, tn.Text.IndexOf(" "c) + 1) & ex.Message & ": " & "filename"
+                    tn.Text = tn.Text.Substring(0, tn.Text.IndexOf(" "c) + 1) & ex.Message & ": " & fn
                 End Try
 
 
@@ -512,19 +513,28 @@ DONE:
             addr = addr.Remove(addr.IndexOf(":"c))
         End If
 
-        Dim tc As New TcpClient(addr, port)
-        Dim cmd1 As Byte() = System.Text.Encoding.ASCII.GetBytes(String.Format("HEAD {0} HTTP/1.1{1}", path, vbCrLf))
-        Dim cmd2 As Byte() = System.Text.Encoding.ASCII.GetBytes(String.Format("Host: {0}{1}{2}", addr, vbCrLf, vbCrLf))
-
-        tc.GetStream.Write(cmd1, 0, cmd1.Length)
-        tc.GetStream.Write(cmd2, 0, cmd2.Length)
-
-        Dim sr As New System.IO.StreamReader(tc.GetStream, System.Text.Encoding.ASCII)
         Dim result As String = ""
-        While sr.Peek > -1
-            result &= sr.ReadLine & vbCrLf
-        End While
-        tc.Close()
+        Try
+            Using tc As New TcpClient(addr, port)
+                Dim ns As IO.Stream = tc.GetStream
+                If p.StartsWith("https://") Then
+                    ns = New Net.Security.SslStream(ns)
+                    CType(ns, Net.Security.SslStream).AuthenticateAsClient(addr)
+                End If
+                Dim cmd1 As Byte() = System.Text.Encoding.ASCII.GetBytes(String.Format("HEAD {0} HTTP/1.1{1}", path, vbCrLf))
+                Dim cmd2 As Byte() = System.Text.Encoding.ASCII.GetBytes(String.Format("Host: {0}{1}{2}", addr, vbCrLf, vbCrLf))
+
+                ns.Write(cmd1, 0, cmd1.Length)
+                ns.Write(cmd2, 0, cmd2.Length)
+
+                Dim sr As New System.IO.StreamReader(ns, System.Text.Encoding.ASCII)
+                While sr.Peek > -1
+                    result &= sr.ReadLine & vbCrLf
+                End While
+            End Using
+        Catch ex As Exception
+            Return ""
+        End Try
 
         Dim test As String = vbCrLf & "Location: "
         If result.IndexOf(test) < 0 Then
@@ -681,6 +691,8 @@ DONE:
     End Sub
 
     Private Sub RunFile(ByVal f As String)
+        If f = "" Then Exit Sub
+
         If System.IO.Path.GetExtension(f).ToLower = SIMS2PACK Or System.IO.Path.GetExtension(f).ToLower = SIMS2SKIN Then
             counts.Sims2PackCount += 1
         End If
@@ -804,7 +816,7 @@ DONE:
             Return np
 
         Catch ex As Exception
-            Return ""
+            Return p
         End Try
     End Function
 
@@ -874,7 +886,7 @@ DONE:
     End Sub
 
     Private Sub fsw_Created(ByVal sender As Object, ByVal e As System.IO.FileSystemEventArgs) Handles fsw.Created
-        Select Case System.IO.Path.GetExtension(e.FullPath)
+        Select Case System.IO.Path.GetExtension(e.FullPath).ToLower
             Case SIMS2PACK, SIMS2SKIN, PACKAGE, ZIP, RAR
                 If IO.File.Exists(e.FullPath) Then
                     Dim fi As New IO.FileInfo(e.FullPath)
@@ -915,17 +927,18 @@ DONE:
     Private Sub wc_DownloadDataCompleted(ByVal sender As Object, ByVal e As System.Net.DownloadDataCompletedEventArgs)
         Dim tn As TreeNode = e.UserState
 
-        If Not e.Cancelled Then
+        If Not e.Cancelled And e.Error Is Nothing Then
             Dim fn As String = IO.Path.Combine(IO.Path.GetTempPath, tn.Tag)
 
-            Dim fs As New IO.FileStream(fn, IO.FileMode.Create)
-
-            fs.Write(e.Result, 0, e.Result.Length)
-            fs.Close()
+            Using fs As New IO.FileStream(fn, IO.FileMode.Create)
+                fs.Write(e.Result, 0, e.Result.Length)
+            End Using
 
             tn.Text = tn.Text.Substring(0, tn.Text.IndexOf(" "c) + 1) & _
                             String.Format("Download Complete ({0})", tn.Tag)
             ProcessDragDrop(sender, New DragEventArgs(New DataObject("FileDrop", {fn}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+        ElseIf Not e.Cancelled Then
+            tn.Text = tn.Text.Substring(0, tn.Text.IndexOf(" "c) + 1) & e.Error.Message & ": " & tn.Tag
         Else
             tn.Text = tn.Text.Substring(0, tn.Text.IndexOf(" "c) + 1) & _
                             String.Format("Download Cancelled ({0})", tn.Tag)
@@ -961,11 +974,11 @@ DONE:
     End Function
 
     Private Sub StartupNextInstance(ByVal sender As Object, ByVal e As Microsoft.VisualBasic.ApplicationServices.StartupNextInstanceEventArgs)
-        Dim url As String = Url1
         If e.CommandLine.Count > 0 Then
             For Each fn In e.CommandLine
                 If fn.StartsWith("mts2://") Then
-                    Dim fid As String = fn.Substring(7, fn.IndexOf("/"c, 7) - 7)
+                    Dim url As String = Url1
+                    Dim fid As String = fn.Substring(7).Split("/"c)(0)
 
                     If GetRemoteFilename(url & fid) = "" Then
                         url = Url2

@@ -41,19 +41,23 @@ Public Class DownloadTests
     End Sub
 
     <Fact>
-    Public Sub ALinkToNoContentOrNotOverHttpIsRefused()
+    Public Sub ALinkToNoContentOrNotOverHttpIsRefusedAndAFailedDownloadIsLogged()
         WithSite(Sub(p, url)
                      p.MakeFile("9-readme.txt")
-                     For Each link In {url & "attachment.php?attachmentid=9", "ftp://127.0.0.1/files/readme", ""}
+                     ' Nothing listens on port 1; the last file is not on the site.
+                     For Each link In {url & "attachment.php?attachmentid=9", "ftp://127.0.0.1/files/readme", "", "http://127.0.0.1:1/getfile.php?file=9", url & "Missing.package"}
                          p.Answer(Of frmPrompt)(Sub(f)
                                                     f.InputText = link
                                                     f.OK_Button.PerformClick()
                                                 End Sub)
                          p.Main.DownloadFileToolStripMenuItem.PerformClick()
                      Next
-                     p.Pump(100)
+                     Dim deadline As Date = Now.AddSeconds(30)
+                     While p.Log.Contains("Downloading Missing.package") And Now < deadline
+                         p.Pump(20)
+                     End While
 
-                     Assert.EndsWith("Invalid File: " & url & "attachment.php?attachmentid=9" & vbLf & "An Error Occurred Downloading ftp://127.0.0.1/files/readme" & vbLf & "An Error Occurred Downloading " & vbLf, p.Log)
+                     Assert.EndsWith("Invalid File: " & url & "attachment.php?attachmentid=9" & vbLf & "An Error Occurred Downloading ftp://127.0.0.1/files/readme" & vbLf & "An Error Occurred Downloading " & vbLf & "An Error Occurred Downloading http://127.0.0.1:1/getfile.php?file=9" & vbLf & "The remote server returned an error: (404) Not Found.: Missing.package" & vbLf, p.Log)
                  End Sub)
     End Sub
 End Class

@@ -28,4 +28,23 @@ Public Class NoFileAssocTests
             File.Delete(Path.Combine(Path.GetTempPath, "Zipped" & id & ".sims2skin"))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub AFileWhoseHandlingFailsIsOpenedWhereItIs()
+        ' The original can't be moved into the folder it is in.
+        Using p As New ProgramUnderTest(Sub(s)
+                                            s.OriginalHandling = frmMain.OriginalHandling.Move
+                                            s.HandlingDirectory = Path.GetDirectoryName(s.DownloadDirectory)
+                                        End Sub)
+            Dim skin As String = p.MakeFile("Skin.sims2skin")
+            p.Answer(Of frmNoFileAssoc)(Sub(f)
+                                            Assert.Equal(skin, f.FileName)
+                                            f.Cancel_Button.PerformClick()
+                                        End Sub)
+
+            p.Run(Sub() p.Drop(skin))
+
+            Assert.True(File.Exists(skin))
+        End Using
+    End Sub
 End Class
