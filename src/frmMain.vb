@@ -572,16 +572,16 @@ DONE:
     Private Function GetSubFiles(ByVal p As String, ByVal searchOption As System.IO.SearchOption)
         Dim zips() As String = System.IO.Directory.GetFiles(p, "*?.zip", searchOption)
         Dim rars() As String = System.IO.Directory.GetFiles(p, "*?.rar", searchOption)
-        Dim forg() As String = System.IO.Directory.GetFiles(p, "*.package", searchOption)
+        Dim pkgs() As String = System.IO.Directory.GetFiles(p, "*.package", searchOption)
         Dim s2ps() As String = System.IO.Directory.GetFiles(p, "*.sims2pack", searchOption)
         Dim s2ks() As String = System.IO.Directory.GetFiles(p, "*.sims2skin", searchOption)
 
-        Dim allFiles(zips.Length + rars.Length + forg.Length + s2ps.Length + s2ks.Length - 1) As String
+        Dim allFiles(zips.Length + rars.Length + pkgs.Length + s2ps.Length + s2ks.Length - 1) As String
         zips.CopyTo(allFiles, 0)
         rars.CopyTo(allFiles, zips.Length)
-        forg.CopyTo(allFiles, zips.Length + rars.Length)
-        s2ps.CopyTo(allFiles, zips.Length + rars.Length + forg.Length)
-        s2ks.CopyTo(allFiles, zips.Length + rars.Length + forg.Length + s2ps.Length)
+        pkgs.CopyTo(allFiles, zips.Length + rars.Length)
+        s2ps.CopyTo(allFiles, zips.Length + rars.Length + pkgs.Length)
+        s2ks.CopyTo(allFiles, zips.Length + rars.Length + pkgs.Length + s2ps.Length)
 
         Return allFiles
 
@@ -764,7 +764,7 @@ DONE:
         End Select
     End Function
 
-    Private Sub DeleteOriginalFilesToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOriginalFileHandling.Click
+    Private Sub mnuOriginalFileHandling_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOriginalFileHandling.Click
         Dim frmHandling As New frmOrigHandling()
         frmHandling.oh = Settings.OriginalHandling
         frmHandling.HandlingDirectory = Settings.HandlingDirectory
@@ -835,7 +835,7 @@ DONE:
         Settings.Save(SettingsFile)
     End Sub
 
-    Private Sub LinkLabel1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkCancel.LinkClicked
+    Private Sub lnkCancel_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkCancel.LinkClicked
         cancel = True
     End Sub
 
