@@ -58,7 +58,7 @@ Partial Public Class frmMain
             Dim fn As String = My.Application.CommandLineArgs(0)
             If fn.StartsWith("mts2://") Then
                 Dim fid As String = fn.Substring(7).Split("/"c)(0)
-                Dim url As String = Url1 + fid.ToString
+                Dim url As String = Url1 + fid
 
                 If GetRemoteFilename(url) = "" Then
                     url = Url2 + fid
@@ -152,7 +152,6 @@ DONE:
     End Function
 
     Private Function ExtractFile(ByRef arc As Object, ByVal entry As Object, ByVal p As String) As Boolean
-        Dim exto As String = p
         If System.IO.Path.GetExtension(p).ToLower = PACKAGE Then
             p = GetNewPath(p)
         End If
@@ -237,7 +236,7 @@ DONE:
                 Continue For
             End If
 
-            Dim fn As String = CStr(entry.name).Replace("/"c, "\"c)
+            Dim fn As String = CStr(entry.Name).Replace("/"c, "\"c)
             fn = fn.Substring(fn.LastIndexOf("\"c) + 1)
             p = CheckPath(IO.Path.Combine(IO.Path.GetTempPath, fn))
 
@@ -348,7 +347,6 @@ DONE:
 #End Region
 
     Private Sub LoadSettings()
-        Dim b As Boolean = True
         If Not System.IO.File.Exists(SettingsFile) Then
             Settings = New SettingsManager
             Settings.Save(SettingsFile)
@@ -390,7 +388,7 @@ DONE:
 
             If .MonitorDirectory <> "" Then
                 Me.fsw.Path = .MonitorDirectory
-                Me.fsw.EnableRaisingEvents = b And Me.mnuEnableMonitoringDir.Checked
+                Me.fsw.EnableRaisingEvents = Me.mnuEnableMonitoringDir.Checked
             End If
 
             LogWindow = New frmLog(Me)
