@@ -275,8 +275,8 @@ DONE:
 
     Private Sub ExtractFailed(ByVal p As String, ByVal tn As TreeNode)
         tn.Text = "Failed to Extract File """ & IO.Path.GetFileName(p) & """"
-        tn.ImageIndex = 2
-        tn.SelectedImageIndex = 2
+        tn.ImageIndex = frmLog.ItemIcon.ErrorIcon
+        tn.SelectedImageIndex = frmLog.ItemIcon.ErrorIcon
     End Sub
 
     Private Sub ExtractSuccess(ByVal p As String, ByVal tn As TreeNode, ByVal crc As Long, Optional ByRef addNumber As Integer = -1, Optional ByVal openFile As Boolean = False, Optional ByVal procFile As Boolean = False)
