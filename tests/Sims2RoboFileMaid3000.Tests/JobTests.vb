@@ -1,5 +1,5 @@
 ''' <summary>
-''' The jobs whose code the first commit already held whole.
+''' The main window's own jobs: dropped files and folders, the watched folder, the menu's settings and Cancel.
 ''' </summary>
 Public Class JobTests
     <Fact>
